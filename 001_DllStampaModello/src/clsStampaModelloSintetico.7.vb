@@ -1,5 +1,5 @@
 Partial Public Class clsStampaModelloSintetico
-    Dim CFSPEZZATO() As String
+    Dim CFSPEZZATO(16) As String
 
     ''' <summary>
     ''' Fills one page from the 8.pdf template: header, then five blocks at Dato(1..16), (101..116),

@@ -1,0 +1,6 @@
+''' <summary>
+''' Small window whose title shows how far the print has got.
+''' </summary>
+Public Class frmProgresso
+
+End Class
