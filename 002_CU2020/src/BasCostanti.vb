@@ -25,9 +25,9 @@ Public Module BasCostanti
                 Base.Execute(Tabella.Value)
             Else
                 For Each Definizione As String In Tabella.Groups(2).Value.Split(","c)
-                    Colonna = Split(Trim(Definizione), " ")(0)
+                    Colonna = Split(Definizione.Trim(), " ")(0)
                     If Not Esistenti.Contains(UCase(Colonna)) Then
-                        Base.Execute("ALTER TABLE " & Tabella.Groups(1).Value & " ADD COLUMN " & Trim(Definizione))
+                        Base.Execute("ALTER TABLE " & Tabella.Groups(1).Value & " ADD COLUMN " & Definizione.Trim())
                     End If
                 Next
             End If

@@ -1,0 +1,138 @@
+Imports DllStampaModello
+
+Public Class StampaModelloTests
+
+    Private ReadOnly Modelli As String = Path.Combine(Radice, "001_DllStampaModello", "Modelli")
+
+    Public Sub New()
+        ' The program prints with Italian separators (frmStart_Load).
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("it-IT")
+    End Sub
+
+    ''' <summary>Prints and merges as the print screens do; returns the pages' text.</summary>
+    Private Function Stampa(ByVal Database As String, ByVal Progressivo As Long, ByVal Ordine As String, ByVal Filtro As String) As String()
+        Dim Cartella As String = NuovaCartella()
+        Using Dialoghi As New Finestre
+            Dim Modello As New clsStampaModelloSintetico
+            Assert.True(Modello.IniziaStampa(Modelli, "1", Jet(Database), "AZ01", Progressivo, Ordine, Filtro))
+            Modello.StampaDefinitivamente("CU", Cartella, True)
+            Assert.Empty(Dialoghi.Testi)
+        End Using
+        Return TestoPagine(Path.Combine(Cartella, "CU.pdf"))
+    End Function
+
+    <Fact>
+    Public Sub StampaTutteLePagineDiOgniPersonaInUnSoloPdf()
+        Dim Pagine() As String = Stampa(NuovoDatabase(True), 0, "PROGRESSIVO", "")
+
+        ' BIANCHI: 1, 2, 3-5 (G2 row), 6, 7 (H row), 8 (L row). VERDI: 1, 2, 6, 9 and 10 (no H row).
+        Assert.Equal(13, Pagine.Length)
+        Assert.Contains("BIANCHI", Pagine(0))
+        Assert.Contains("28.500,50", Pagine(1))
+        Assert.Contains("30     06    2019", Pagine(2))
+        Assert.Contains("350,00", Pagine(3))
+        Assert.Contains("ZZ - Nota di prova", Pagine(5))
+        Assert.Contains("5.000,00", Pagine(6))
+        Assert.Contains("CASSA EDILE", Pagine(7))
+        Assert.Contains("VERDI", Pagine(8))
+        Assert.Contains("19.000,00", Pagine(9))
+        Assert.Contains("VRDGPP75D12F205Z", Pagine(10))
+        Assert.Contains("GIUSEPPE", Pagine(11))
+        Assert.Contains("V   R   D   G   P   P   7   5   D   1   2   F   2   0   5   Z", Pagine(12))
+        ' Amounts are padded in a fixed-width font, so their commas line up under each other.
+        Assert.Equal(Pagine(1).Split(ControlChars.Lf)(1).IndexOf("28.500,50") + 6, Pagine(9).Split(ControlChars.Lf)(1).IndexOf("19.000,00") + 6)
+    End Sub
+
+    <Fact>
+    Public Sub UnProgressivoStampaUnaPersonaESenzaLB001001NienteFoglio8()
+        Dim Database As String = NuovoDatabase(True)
+        Esegui(Database, "UPDATE L SET LB001001 = @p0", "")
+
+        Dim Pagine() As String = Stampa(Database, 1, "PROGRESSIVO", "")
+
+        Assert.Equal(7, Pagine.Length)
+        Assert.All(Pagine, Sub(Pagina) Assert.Contains("BNCLRA80C45A944K", Pagina))
+        Assert.DoesNotContain(Pagine, Function(Pagina) Pagina.Contains("CASSA EDILE"))
+    End Sub
+
+    <Fact>
+    Public Sub OrdinaEFiltraSullaColonnaScelta()
+        Dim Database As String = NuovoDatabase(True)
+        For Each Tabella As String In {"G1", "G2", "G3", "H", "L"}
+            Esegui(Database, "DELETE FROM " & Tabella)
+        Next
+
+        ' Each person now gets pages 1, 9 and 10; the column name is matched trimmed and in any case.
+        Dim Pagine() As String = Stampa(Database, 0, " nome ", "")
+        Assert.Equal(6, Pagine.Length)
+        Assert.Contains("GIUSEPPE", Pagine(0))
+        Assert.Contains("LAURA", Pagine(3))
+
+        Pagine = Stampa(Database, 0, "COGNOME", "BIANCHI")
+        Assert.Equal(3, Pagine.Length)
+        Assert.All(Pagine, Sub(Pagina) Assert.DoesNotContain("VERDI", Pagina))
+    End Sub
+
+    <Fact>
+    Public Sub ModelliMancantiNonCostruisconoNulla()
+        Using Dialoghi As New Finestre
+            Dim Modello As New clsStampaModelloSintetico
+            Assert.False(Modello.IniziaStampa(NuovaCartella(), "1", Jet(NuovoDatabase(True)), "AZ01", 0, "PROGRESSIVO", ""))
+            Assert.Empty(Dialoghi.Testi)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SenzaPagineNessunFileEUnAvviso()
+        Dim Cartella As String = NuovaCartella()
+        Using Dialoghi As New Finestre
+            Dim Modello As New clsStampaModelloSintetico
+            Assert.True(Modello.IniziaStampa(Modelli, "99", Jet(NuovoDatabase(True)), "AZ01", 0, "PROGRESSIVO", ""))
+            Modello.StampaDefinitivamente("CU", Cartella, False)
+            Assert.Equal({"Controllo:: Nessuna stampa creata"}, Dialoghi.Testi)
+        End Using
+        Assert.Empty(Directory.GetFiles(Cartella))
+    End Sub
+
+    <Fact>
+    Public Sub UnFileEsistenteNonVieneSovrascritto()
+        Dim Database As String = NuovoDatabase(True)
+        Dim Cartella As String = NuovaCartella()
+        File.WriteAllText(Path.Combine(Cartella, "CU.pdf"), "precedente")
+        For Each Tabella As String In {"G1", "G2", "G3", "H", "L"}
+            Esegui(Database, "DELETE FROM " & Tabella)
+        Next
+
+        Using Dialoghi As New Finestre
+            Dim Modello As New clsStampaModelloSintetico
+            Modello.IniziaStampa(Modelli, "1", Jet(Database), "AZ01", 2, "PROGRESSIVO", "")
+            Modello.StampaDefinitivamente("CU", Cartella, False)
+            Assert.Equal({"Creazione file ultimata: Il file PDF è stato salvato nella cartella " & Cartella & "\CU- Copia(1).pdf."}, Dialoghi.Testi)
+        End Using
+        Assert.Equal("precedente", File.ReadAllText(Path.Combine(Cartella, "CU.pdf")))
+        Assert.Equal(3, TestoPagine(Path.Combine(Cartella, "CU- Copia(1).pdf")).Length)
+    End Sub
+
+    <Fact>
+    Public Sub FormattaADestraAllineaGliImporti()
+        Assert.Equal("     1.234,50", DllStampaModello.BasCostanti.FormattaADestra("1234,5", 13, 2))
+        Assert.Equal("    0,000", DllStampaModello.BasCostanti.FormattaADestra(0, 9, 3))
+        Assert.Equal("12,00", DllStampaModello.BasCostanti.FormattaADestra(12, 3, 2))
+        Assert.Equal("", DllStampaModello.BasCostanti.FormattaADestra("", 13, 2))
+        Assert.Equal("", DllStampaModello.BasCostanti.FormattaADestra(DBNull.Value, 13, 2))
+        Assert.Equal("ESENTE", DllStampaModello.BasCostanti.FormattaADestra("ESENTE", 13, 2))
+    End Sub
+
+    <Fact>
+    Public Sub DaBooleanAXSegnaSoloIValoriVeri()
+        Assert.Equal("X", DllStampaModello.BasCostanti.DaBooleanAX(True))
+        Assert.Equal("X", DllStampaModello.BasCostanti.DaBooleanAX("True"))
+        Assert.Equal("X", DllStampaModello.BasCostanti.DaBooleanAX("1"))
+        Assert.Equal("X", DllStampaModello.BasCostanti.DaBooleanAX(-1))
+        Assert.Equal("", DllStampaModello.BasCostanti.DaBooleanAX(False))
+        Assert.Equal("", DllStampaModello.BasCostanti.DaBooleanAX("False"))
+        Assert.Equal("", DllStampaModello.BasCostanti.DaBooleanAX("0"))
+        Assert.Equal("", DllStampaModello.BasCostanti.DaBooleanAX(""))
+    End Sub
+
+End Class
