@@ -1,5 +1,3 @@
-Imports System.Xml.Linq
-
 Public Class CU2020Tests
 
     Private Shared Function Impostazioni(ByVal Casa As String) As String

@@ -1,5 +1,3 @@
-Imports DllStampaModello
-
 Public Class StampaModelloTests
 
     Private ReadOnly Modelli As String = Path.Combine(Radice, "001_DllStampaModello", "Modelli")
@@ -71,6 +69,30 @@ Public Class StampaModelloTests
         Pagine = Stampa(Database, 0, "COGNOME", "BIANCHI")
         Assert.Equal(3, Pagine.Length)
         Assert.All(Pagine, Sub(Pagina) Assert.DoesNotContain("VERDI", Pagina))
+    End Sub
+
+    <Fact>
+    Public Sub UnCampoIlleggibileChiedeSeProseguireEConNSiFerma()
+        Dim Database As String = NuovoDatabase(True)
+        Esegui(Database, "UPDATE G1 SET DB001415 = NULL WHERE PROGRESSIVO = 1")
+
+        For Each Risposta As DialogResult In {DialogResult.Yes, DialogResult.No}
+            Dim Cartella As String = NuovaCartella()
+            Using Dialoghi As New Finestre With {.Risposta = Risposta}
+                Dim Modello As New clsStampaModelloSintetico
+                Assert.True(Modello.IniziaStampa(Modelli, "1", Jet(Database), "AZ01", 1, "PROGRESSIVO", ""))
+                Assert.Contains("DBNull", Assert.Single(Dialoghi.Testi))
+                Modello.StampaDefinitivamente("CU", Cartella, True)
+            End Using
+            ' Going on leaves the date empty and makes every page; "N" stops after page 2.
+            Dim Pagine() As String = TestoPagine(Path.Combine(Cartella, "CU.pdf"))
+            If Risposta = DialogResult.Yes Then
+                Assert.Equal(8, Pagine.Length)
+                Assert.DoesNotContain("06    2019", Pagine(2))
+            Else
+                Assert.Equal(2, Pagine.Length)
+            End If
+        Next
     End Sub
 
     <Fact>

@@ -1,5 +1,3 @@
-Imports Mono.Data.Sqlite
-
 ' Dialogs and print runs share the one UI thread and the temporary page folder.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
@@ -57,18 +55,20 @@ End Module
 
 ''' <summary>
 ''' Closes every message box that opens on this thread and records its caption and text, so an
-''' unexpected dialog fails the test instead of stopping the run.
+''' unexpected dialog fails the test instead of stopping the run. With a Risposta, that button
+''' answers it instead.
 ''' </summary>
 Class Finestre
     Implements IDisposable
     Public ReadOnly Testi As New List(Of String)
+    Public Risposta As DialogResult = DialogResult.None
     Private WithEvents Orologio As New Timer With {.Interval = 200, .Enabled = True}
 
     Private Sub Orologio_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Orologio.Tick
         For Each Modulo As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
             If Modulo.GetType().Name = "MessageBoxForm" Then
                 Testi.Add(Modulo.Text & ": " & CStr(Modulo.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Modulo)))
-                Modulo.Close()
+                If Risposta = DialogResult.None Then Modulo.Close() Else Modulo.DialogResult = Risposta
             End If
         Next
     End Sub

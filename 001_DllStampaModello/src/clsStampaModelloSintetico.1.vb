@@ -1,5 +1,3 @@
-Imports System.IO
-
 Partial Public Class clsStampaModelloSintetico
     ' The company's tax code whole and split one character per slot (1 to 16).
     Private CFAZINTERO As String = ""
@@ -15,8 +13,8 @@ Partial Public Class clsStampaModelloSintetico
 
     Public Sub New()
         FrmL = New frmLista
-        StrTmp = Path.Combine(Path.GetTempPath(), "StampaModelloCU")
-        If Not Directory.Exists(StrTmp) Then Directory.CreateDirectory(StrTmp)
+        StrTmp = IO.Path.Combine(IO.Path.GetTempPath(), "StampaModelloCU")
+        If Not IO.Directory.Exists(StrTmp) Then IO.Directory.CreateDirectory(StrTmp)
     End Sub
 
     ''' <summary>
@@ -24,7 +22,7 @@ Partial Public Class clsStampaModelloSintetico
     ''' </summary>
     Public Function ControllaEsistenzaModelli(ByVal Path As String) As Boolean
         For Numero As Integer = 1 To 10
-            If Not File.Exists(System.IO.Path.Combine(Path, Numero & ".pdf")) Then Return False
+            If Not IO.File.Exists(IO.Path.Combine(Path, Numero & ".pdf")) Then Return False
         Next
         Return True
     End Function

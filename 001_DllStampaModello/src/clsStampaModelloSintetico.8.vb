@@ -1,12 +1,10 @@
-Imports PDFCreatorPilotLib
-
 Partial Public Class clsStampaModelloSintetico
 
     ''' <summary>
     ''' Writes the module number in the header boxes: a one-character value goes in the right
     ''' box at 560, two characters fill both, any other length prints nothing.
     ''' </summary>
-    Private Sub ScriviModulo(ByVal Doc As PDFDocument4, ByVal MODULO As String)
+    Private Sub ScriviModulo(ByVal Doc As PDFCreatorPilotLib.PDFDocument4, ByVal MODULO As String)
         If Len(MODULO) = 2 Then
             Doc.ShowTextAt(544, 27, Mid(MODULO, 1, 1))
             Doc.ShowTextAt(560, 27, Mid(MODULO, 2, 1))

@@ -1,7 +1,6 @@
 ' Stand-in for ADO (ADODB), a COM library that can't be had here. It holds only the members that
 ' the program and the library call, and hands the SQL, unchanged, to SQLite through
 ' Mono.Data.Sqlite. The database file named by the connection string is a SQLite file.
-Imports Mono.Data.Sqlite
 
 Namespace Global.ADODB
 
