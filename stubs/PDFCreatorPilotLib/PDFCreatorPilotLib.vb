@@ -2,6 +2,7 @@
 ' only the members that the library calls and does the work on PdfSharpCore: it opens a template,
 ' writes text at points measured from the page's top-left corner, appends the pages of other
 ' files and saves. "Lucida Console" is drawn with DejaVu Sans Mono, a fixed-width Debian font.
+
 Namespace Global.PDFCreatorPilotLib
 
     Public Enum fontCharset
