@@ -46,9 +46,7 @@ Partial Public Class clsStampaModelloSintetico
     Public Sub CreaFoglio7(ByVal Dato() As String, ByVal PROGRESSIVO As String, ByVal MODULO As String, ByVal CF As String)
         Dim Pdf7 As New PDFCreatorPilotLib.PDFDocument4
         Dim Font As Integer
-        Dim Colonne() As Integer = {134, 242, 352, 462}
         Dim Riga As Integer
-        Dim Colonna As Integer
 
         Pdf7.SetLicenseData("Studio Esempio", "LICENSE-KEY-PLACEHOLDER")
         Pdf7.Open(PathModelli & "\7.pdf", "")
@@ -76,33 +74,29 @@ Partial Public Class clsStampaModelloSintetico
         Pdf7.ShowTextAt(462, Riga, FormattaADestra(Dato(9), 16, 2))
 
         ' Slots 10 to 21, 29, 30 and 32 to 39 are amounts, four to a row.
-        Riga = 125
-        Colonna = 0
-        For Each Slot As Integer In New Integer() {10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 20, 21, 29, 30, 32, 33, 34, 35, 36, 37, 38, 39}
-            Pdf7.ShowTextAt(Colonne(Colonna), Riga, FormattaADestra(Dato(Slot), 16, 2))
-            Colonna += 1
-            If Colonna = 4 Then
-                Colonna = 0
-                Riga += 24
-            End If
-        Next
+        Riga = ScriviImporti(Pdf7, Dato, {10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 20, 21, 29, 30, 32, 33, 34, 35, 36, 37, 38, 39}, 125)
 
         ' Each later block starts with a code followed by its amounts.
         For Each Blocco As Integer() In New Integer()() {New Integer() {41, 42}, New Integer() {52, 53, 54, 55, 56, 57, 58, 59, 60, 61, 62}, New Integer() {71, 72, 73}, New Integer() {101, 102, 103, 104, 105, 106, 107, 108}, New Integer() {131, 132, 133, 134, 135, 136, 137, 138}}
             Riga += 36
             Pdf7.ShowTextAt(60, Riga, Dato(Blocco(0)))
-            Colonna = 0
-            For Indice As Integer = 1 To Blocco.Length - 1
-                Pdf7.ShowTextAt(Colonne(Colonna), Riga, FormattaADestra(Dato(Blocco(Indice)), 16, 2))
-                Colonna += 1
-                If Colonna = 4 AndAlso Indice < Blocco.Length - 1 Then
-                    Colonna = 0
-                    Riga += 24
-                End If
-            Next
+            Riga = ScriviImporti(Pdf7, Dato, Blocco.Skip(1).ToArray(), Riga)
         Next
 
         SalvaFile(Pdf7)
     End Sub
+
+    ''' <summary>
+    ''' Writes the amounts of the given slots of Dato four to a row, from row Riga down, 24 points
+    ''' apart, and returns the row of the last one.
+    ''' </summary>
+    Private Function ScriviImporti(ByVal Doc As PDFCreatorPilotLib.PDFDocument4, ByVal Dato() As String, ByVal Slot() As Integer, ByVal Riga As Integer) As Integer
+        Dim Colonne() As Integer = {134, 242, 352, 462}
+        For Indice As Integer = 0 To Slot.Length - 1
+            If Indice > 0 AndAlso Indice Mod 4 = 0 Then Riga += 24
+            Doc.ShowTextAt(Colonne(Indice Mod 4), Riga, FormattaADestra(Dato(Slot(Indice)), 16, 2))
+        Next
+        Return Riga
+    End Function
 
 End Class
