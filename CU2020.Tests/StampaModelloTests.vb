@@ -19,6 +19,15 @@ Public Class StampaModelloTests
         Return TestoPagine(Path.Combine(Cartella, "CU.pdf"))
     End Function
 
+    ''' <summary>The example data without module rows: each person then gets pages 1, 9 and 10.</summary>
+    Private Shared Function DatabaseSenzaModuli() As String
+        Dim Database As String = NuovoDatabase(True)
+        For Each Tabella As String In {"G1", "G2", "G3", "H", "L"}
+            Esegui(Database, "DELETE FROM " & Tabella)
+        Next
+        Return Database
+    End Function
+
     <Fact>
     Public Sub StampaTutteLePagineDiOgniPersonaInUnSoloPdf()
         Dim Pagine() As String = Stampa(NuovoDatabase(True), 0, "PROGRESSIVO", "")
@@ -55,12 +64,9 @@ Public Class StampaModelloTests
 
     <Fact>
     Public Sub OrdinaEFiltraSullaColonnaScelta()
-        Dim Database As String = NuovoDatabase(True)
-        For Each Tabella As String In {"G1", "G2", "G3", "H", "L"}
-            Esegui(Database, "DELETE FROM " & Tabella)
-        Next
+        Dim Database As String = DatabaseSenzaModuli()
 
-        ' Each person now gets pages 1, 9 and 10; the column name is matched trimmed and in any case.
+        ' The column name is matched trimmed and in any case.
         Dim Pagine() As String = Stampa(Database, 0, " nome ", "")
         Assert.Equal(6, Pagine.Length)
         Assert.Contains("GIUSEPPE", Pagine(0))
@@ -118,12 +124,9 @@ Public Class StampaModelloTests
 
     <Fact>
     Public Sub UnFileEsistenteNonVieneSovrascritto()
-        Dim Database As String = NuovoDatabase(True)
+        Dim Database As String = DatabaseSenzaModuli()
         Dim Cartella As String = NuovaCartella()
         File.WriteAllText(Path.Combine(Cartella, "CU.pdf"), "precedente")
-        For Each Tabella As String In {"G1", "G2", "G3", "H", "L"}
-            Esegui(Database, "DELETE FROM " & Tabella)
-        Next
 
         Using Dialoghi As New Finestre
             Dim Modello As New clsStampaModelloSintetico
