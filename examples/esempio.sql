@@ -1,6 +1,6 @@
 -- Sample data for the library's example: one company, its frontispiece and two persons.
 -- The first has a G1 module with G2 and G3 rows, one H row and one L row; the second has a G1
--- module only, so it gets pages 9 and 10. Make the database with:
+-- module only (its date DB001415 left unset), so it gets pages 9 and 10. Make the database with:
 --   sqlite3 esempio.mdb < ../002_CU2020/src/DatiCU2020.sql && sqlite3 esempio.mdb < esempio.sql
 INSERT INTO AB_AZIENDE (CodiceAz, CF, PERSONA, RS, TEL_FAX, EMAIL, RCFRS, RCF, RCODICECARICA, RCOGNOME, RNOME, COMUNE, PR, CAP, INDIRIZZO, CODICEATTIVITA, CODICESEDE)
 VALUES ('AZ01', '01234567890', 0, 'ROSSI COSTRUZIONI SRL', '0511234567', 'info@rossi.example', 'RSSMRA60A01A944X', '01234567890', '1', 'ROSSI', 'MARIO', 'BOLOGNA', 'BO', '40100', 'VIA ROMA 1', '412000', '1');
@@ -14,8 +14,8 @@ VALUES (1, 'AZ01', 2, 'VRDGPP75D12F205Z', 'VERDI', 'GIUSEPPE', 'M', '1975-04-12'
 
 INSERT INTO G1 (ID, CodiceAz, PROGRESSIVO, MODULO, DB001001, DB001006, DB001008, DB001009, DB001415, DB001021, DB001022)
 VALUES (1, 'AZ01', 1, 1, 28500.5, '2', '2019-01-01', '2019-12-31', '2019-06-30', 6200, 400);
-INSERT INTO G1 (ID, CodiceAz, PROGRESSIVO, MODULO, DB001001, DB001006, DB001008, DB001009, DB001415, DB001021)
-VALUES (1, 'AZ01', 2, 1, 19000, '1', '2019-02-01', '2019-12-31', '2019-06-30', 3900);
+INSERT INTO G1 (ID, CodiceAz, PROGRESSIVO, MODULO, DB001001, DB001006, DB001008, DB001009, DB001021)
+VALUES (1, 'AZ01', 2, 1, 19000, '1', '2019-02-01', '2019-12-31', 3900);
 
 INSERT INTO G2 (ID, CodiceAz, PROGRESSIVO, MODULO, DB001512, DB001704) VALUES (1, 'AZ01', 1, 1, 1200, 350);
 INSERT INTO G3 (ID, CodiceAz, PROGRESSIVO, MODULO, DF001801, ANNOTAZIONI)
