@@ -80,25 +80,56 @@ Public Class StampaModelloTests
     <Fact>
     Public Sub UnCampoIlleggibileChiedeSeProseguireEConNSiFerma()
         Dim Database As String = NuovoDatabase(True)
-        Esegui(Database, "UPDATE G1 SET DB001415 = NULL WHERE PROGRESSIVO = 1")
+        Esegui(Database, "UPDATE G1 SET DB001010 = NULL, DB001415 = NULL, DB001444 = NULL WHERE PROGRESSIVO = 1")
+        Esegui(Database, "UPDATE G2 SET DB001706 = NULL")
 
         For Each Risposta As DialogResult In {DialogResult.Yes, DialogResult.No}
             Dim Cartella As String = NuovaCartella()
             Using Dialoghi As New Finestre With {.Risposta = Risposta}
                 Dim Modello As New clsStampaModelloSintetico
-                Assert.True(Modello.IniziaStampa(Modelli, "1", Jet(Database), "AZ01", 1, "PROGRESSIVO", ""))
-                Assert.Contains("DBNull", Assert.Single(Dialoghi.Testi))
+                Assert.Equal(Risposta = DialogResult.Yes, Modello.IniziaStampa(Modelli, "1", Jet(Database), "AZ01", 1, "PROGRESSIVO", ""))
+                ' One question a field; an unset flag then prints as an empty box.
+                Assert.Equal(If(Risposta = DialogResult.Yes, 4, 1), Dialoghi.Testi.Count)
+                Assert.All(Dialoghi.Testi, Sub(Testo) Assert.Contains("DBNull", Testo))
                 Modello.StampaDefinitivamente("CU", Cartella, True)
             End Using
-            ' Going on leaves the date empty and makes every page; "N" stops after page 2.
+            ' Going on leaves the fields empty and makes every page; "N" stops after page 1.
             Dim Pagine() As String = TestoPagine(Path.Combine(Cartella, "CU.pdf"))
             If Risposta = DialogResult.Yes Then
                 Assert.Equal(8, Pagine.Length)
                 Assert.DoesNotContain("06    2019", Pagine(2))
             Else
-                Assert.Equal(2, Pagine.Length)
+                Assert.Single(Pagine)
             End If
         Next
+    End Sub
+
+    <Fact>
+    Public Sub UnaPaginaNonSalvataNonFermaLaStampa()
+        Using Dialoghi As New Finestre With {.Risposta = DialogResult.Yes}
+            Dim Modello As New clsStampaModelloSintetico
+            ' The temporary folder is gone, so no page can be saved; going on must not hang.
+            Directory.Delete(Path.Combine(Path.GetTempPath(), "StampaModelloCU"), True)
+            Assert.True(Modello.IniziaStampa(Modelli, "1", Jet(DatabaseSenzaModuli()), "AZ01", 2, "PROGRESSIVO", ""))
+            Assert.Equal(3, Dialoghi.Testi.Count)
+            Assert.All(Dialoghi.Testi, Sub(Testo) Assert.Contains("SalvaFile", Testo))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NullaDellaPersonaPrecedentePassaAllaSuccessiva()
+        Dim Database As String = NuovoDatabase(True)
+        ' After BIANCHI (G3 row, 16-character code) comes VERDI: a G2 row but no G3 row, 11 characters.
+        Esegui(Database, "UPDATE D SET CF = @p0 WHERE PROGRESSIVO = 2", "12345678901")
+        Esegui(Database, "INSERT INTO G2 (ID, CodiceAz, PROGRESSIVO, MODULO) VALUES (1, 'AZ01', 2, 1)")
+
+        Dim Pagine() As String = Stampa(Database, 0, "PROGRESSIVO", "")
+
+        ' BIANCHI: 1 to 8; VERDI: 1 to 6, 9 and 10.
+        Assert.Equal(16, Pagine.Length)
+        Assert.Contains("150,00", Pagine(4))
+        Assert.DoesNotContain("150,00", Pagine(12))
+        Assert.Equal("1   2   3   4   5   6   7   8   9   0   1", Pagine(15).Trim())
     End Sub
 
     <Fact>

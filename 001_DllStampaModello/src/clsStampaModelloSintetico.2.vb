@@ -130,8 +130,12 @@ GestioneErrori:
         ItemL.SubItems.Add(SottoItemL)
         FrmL.lstvLista.Items.Add(ItemL)
 
-        Do
-        Loop Until File.Exists(NomeF) = True
+        ' Waits up to a second for the file; a save that failed and was resumed leaves none.
+        Dim Attese As Integer = 0
+        Do Until File.Exists(NomeF) = True Or Attese = 10
+            Thread.Sleep(100)
+            Attese = Attese + 1
+        Loop
         ' This pause keeps consecutive calls at least one second apart, so the next time-based
         ' name is different.
         Thread.Sleep(1000)

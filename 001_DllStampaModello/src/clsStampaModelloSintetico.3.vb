@@ -89,8 +89,8 @@ Partial Public Class clsStampaModelloSintetico
             End If
         End If
 
-        ' CBool needs "True", "False" or a number here; an empty or other string throws and the
-        ' file is never saved.
+        ' An empty flag becomes "0" so CBool yields False instead of throwing on an empty string.
+        If Len(Dato(10)) = 0 Then Dato(10) = "0"
         m_Doc.ShowTextAt(514, Y, DaBooleanAX(CBool(Dato(10))))
 
         If Dato(11) = "0" Then Dato(11) = ""
@@ -116,7 +116,10 @@ Partial Public Class clsStampaModelloSintetico
         Y = 255
 
 
-        ' Same rule for these three check marks: each entry must convert with CBool.
+        ' Same rule for these three check marks.
+        If Len(Dato(53)) = 0 Then Dato(53) = "0"
+        If Len(Dato(54)) = 0 Then Dato(54) = "0"
+        If Len(Dato(55)) = 0 Then Dato(55) = "0"
         m_Doc.ShowTextAt(123, Y, DaBooleanAX(CBool(Dato(53))))
         m_Doc.ShowTextAt(166, Y, DaBooleanAX(CBool(Dato(54))))
         m_Doc.ShowTextAt(210, Y, DaBooleanAX(CBool(Dato(55))))

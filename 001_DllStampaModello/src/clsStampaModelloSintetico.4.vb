@@ -84,8 +84,9 @@ Partial Public Class clsStampaModelloSintetico
         PdfBuilder.ShowTextAt(142, Riga, BasCostanti.FormattaADestra(Dato(440), 13, 2))
         PdfBuilder.ShowTextAt(235, Riga, BasCostanti.FormattaADestra(Dato(441), 13, 2))
         PdfBuilder.ShowTextAt(332, Riga, BasCostanti.FormattaADestra(Dato(442), 13, 2))
-        ' CBool accepts "True", "False" or numeric text. An empty or other string throws
-        ' InvalidCastException here, because this index gets no default.
+        ' An empty flag becomes "0" so CBool yields False instead of throwing on an empty
+        ' string.
+        If Len(Dato(444)) = 0 Then Dato(444) = "0"
         PdfBuilder.ShowTextAt(440, Riga, BasCostanti.DaBooleanAX(CBool(Dato(444))))
 
         Riga = 278

@@ -170,8 +170,8 @@ Partial Public Class clsStampaModelloSintetico
 
         ContRipet = 242
         Doc.ShowTextAt(135.0, CSng(ContRipet), Dato(705))
-        ' Unlike the grid marks, this value gets no empty check, so an empty or non-boolean
-        ' Dato(706) throws before the file is saved.
+        ' An empty flag becomes "0" so CBool yields False instead of throwing on an empty string.
+        If Len(Dato(706)) = 0 Then Dato(706) = "0"
         Doc.ShowTextAt(358.0, CSng(ContRipet), DaBooleanAX(CBool(Dato(706))))
 
         ContRipet = 281

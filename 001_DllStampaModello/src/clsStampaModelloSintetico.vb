@@ -227,6 +227,7 @@ Partial Public Class clsStampaModelloSintetico
 
                 'CF
                 Cmodello01(12) = ril.Fields("CF").Value
+                SvuotaCampi(CFSPEZZATO, 1, 16)
                 If Len(ril.Fields("CF").Value) > 0 Then
                     For K1 = 1 To Len(ril.Fields("CF").Value)
                         CFSPEZZATO(K1) = Mid(ril.Fields("CF").Value, K1, 1)
@@ -642,6 +643,7 @@ Partial Public Class clsStampaModelloSintetico
                         CreaFoglio4(modello1003, ril1.Fields("PROGRESSIVO").Value, ril1.Fields("MODULO").Value, ril.Fields("CF").Value, qDB006)
 
                         'modello 1004
+                        SvuotaCampi(modello1004, 0, 920)
                         For K1 = 1 To 51
                             If K1 <> 13 Then
                                 modello1004(K1) = ril2.Fields("DC001" & Format(K1, "000").ToString).Value
@@ -963,11 +965,13 @@ Partial Public Class clsStampaModelloSintetico
 
         Return Resp
 errori:
-        ' Only the answer "N" stops the run. It returns Resp as it stands, which is True unless
-        ' ControllaEsistenzaModelli failed.
+        ' Only the answer "N" stops the run: the connection is closed and False is returned.
         If GestioneERRORE(Err.Number, Err.Description, "DLLStampaModello - InizioStampa", False) <> "N" Then
             Resume Next
         End If
+        Base.Close()
+        Base = Nothing
+        Resp = False
         Cursor.Current = Cursors.Default
 
         Return Resp

@@ -113,6 +113,7 @@ Public NotInheritable Class frmStart
                     End
                 End If
             End If
+            Me.Enabled = False
 
         End If
         SaveSetting("CU2020", "Costanti", "TipoServer", TipoServerDB)

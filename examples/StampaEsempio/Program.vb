@@ -15,7 +15,7 @@ Module Program
         Dim Stampa As New DllStampaModello.clsStampaModelloSintetico
         Dim Connessione As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source= " & Argomenti(0) & ";Mode=ReadWrite|Share Deny None;Persist Security Info=False;"
         If Not Stampa.IniziaStampa(Argomenti(1), Argomenti(3), Connessione, Argomenti(2), 0, "PROGRESSIVO", "") Then
-            Console.WriteLine("Modelli mancanti in " & Argomenti(1))
+            Console.WriteLine("Stampa interrotta, o modelli mancanti in " & Argomenti(1))
             Environment.Exit(1)
         End If
         Stampa.StampaDefinitivamente(Argomenti(5), Argomenti(4), True)
