@@ -1,13 +1,6 @@
-Imports System.Data.OleDb
-Imports System.Data.SqlClient
 Imports PDFCreatorPilotLib
-Imports System.Runtime.InteropServices
 Imports System.IO
-Imports ADODB.Recordset
-Imports ADODB
 Imports System.Threading
-Imports System.Windows.Forms
-Imports ZallaFenGestioneErrore.BasGestioneErrore
 
 Partial Public Class clsStampaModelloSintetico
     Private PDFPrincipale As PDFDocument4

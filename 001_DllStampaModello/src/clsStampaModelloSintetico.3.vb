@@ -1,4 +1,3 @@
-Imports ZallaFenGestioneErrore
 Imports PDFCreatorPilotLib
 
 Partial Public Class clsStampaModelloSintetico

@@ -1,5 +1,3 @@
-Imports ZallaFenGestioneErrore
-
 Partial Public Class clsStampaModelloSintetico
 
     ''' <summary>

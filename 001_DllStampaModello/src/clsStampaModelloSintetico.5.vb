@@ -1,8 +1,3 @@
-Imports VB = Microsoft.VisualBasic
-Imports ZallaFenGestioneErrore
-Imports PDFCreatorPilotLib
-Imports DllStampaModello.BasCostanti
-
 Partial Public Class clsStampaModelloSintetico
 
     Sub CreaFoglio4(ByVal Dato() As String, ByVal PROGRESSIVO As String, ByVal MODULO As String, ByVal CF As String, ByVal DatoG() As String)

@@ -1,5 +1,4 @@
 Imports System.Threading
-Imports System.Runtime.InteropServices
 Imports RegistrazioneCU2020
 Imports ADODB
 
