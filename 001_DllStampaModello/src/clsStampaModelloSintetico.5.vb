@@ -6,18 +6,18 @@ Partial Public Class clsStampaModelloSintetico
         Dim Font As Integer
 
         Dim Cont As Short
-        Dim ContRipet As Integer
+        Dim Riga As Integer
         Dim Mod1 As String = ""
         Dim Mod2 As String = ""
 
         Doc = New PDFCreatorPilotLib.PDFDocument4
         Doc.SetLicenseData("YOUR_LICENSE_NAME", "YOUR_LICENSE_KEY")
-        Doc.Open(PathModelli & "\" & "4.pdf")
+        Doc.Open(PathModelli & "\4.pdf")
         ' A fixed-width font keeps padded values aligned in their boxes.
         Font = Doc.AddFont("Lucida Console")
         Doc.UseFont(Font, 8)
 
-        Doc.ShowTextAt(128.0, 27.0, CF)
+        Doc.ShowTextAt(128, 27, CF)
 
         ' A one-digit module number goes in the right-hand box at 560, so "7" prints like the
         ' second digit of "07". Any other length prints nothing.
@@ -25,12 +25,12 @@ Partial Public Class clsStampaModelloSintetico
             Mod1 = Mid(MODULO, 1, 1)
             Mod2 = Mid(MODULO, 2, 1)
             '24/02/2005
-            Doc.ShowTextAt(544.0, 27.0, Mod1)
-            Doc.ShowTextAt(560.0, 27.0, Mod2)
+            Doc.ShowTextAt(544, 27, Mod1)
+            Doc.ShowTextAt(560, 27, Mod2)
         ElseIf Len(MODULO) = 1 Then
             Mod1 = Mid(MODULO, 1, 1)
             '24/02/2005
-            Doc.ShowTextAt(560.0, 27.0, Mod1)
+            Doc.ShowTextAt(560, 27, Mod1)
         End If
 
         ' The normalisation writes back into DatoG, so the caller's array holds the blanked values
@@ -46,10 +46,8 @@ Partial Public Class clsStampaModelloSintetico
                 ' These are the check-mark cells: the first row's mark at index 1, then the last
                 ' cell of each later row (10, 18 … 66).
                 Case 1, 10, 18, 26, 34, 42, 50, 58, 66
-                    ' Comparing a length with "0" converts the string to a number, so this only
-                    ' tests for a non-empty value. It keeps CBool away from empty strings, which
-                    ' it cannot convert.
-                    If Len(DatoG(Cont)) > "0" Then
+                    ' Only a non-empty value is converted: CBool cannot convert an empty string.
+                    If Len(DatoG(Cont)) > 0 Then
                         If DatoG(Cont) <> "X" Then
                             ' "True", "False" or numeric text become a check mark or a blank. Any
                             ' other text throws here, and an existing "X" passes through
@@ -65,126 +63,126 @@ Partial Public Class clsStampaModelloSintetico
         Next Cont
 
         ' The first row prints only three values, and its check mark sits at x 139 instead of 545.
-        ContRipet = 73
-        Doc.ShowTextAt(139.0, CSng(ContRipet), DatoG(1))
-        Doc.ShowTextAt(242.0, CSng(ContRipet), DatoG(2))
-        Doc.ShowTextAt(435.0, CSng(ContRipet), DatoG(3))
+        Riga = 73
+        Doc.ShowTextAt(139, Riga, DatoG(1))
+        Doc.ShowTextAt(242, Riga, DatoG(2))
+        Doc.ShowTextAt(435, Riga, DatoG(3))
 
         ' This row has no field at x 175, so it holds 7 values. The rows from 98 onward hold 8
         ' values each, 12 points apart.
-        ContRipet = 85
-        Doc.ShowTextAt(139.0, CSng(ContRipet), DatoG(4))
-        Doc.ShowTextAt(213.0, CSng(ContRipet), DatoG(5))
-        Doc.ShowTextAt(242.0, CSng(ContRipet), DatoG(6))
-        Doc.ShowTextAt(435.0, CSng(ContRipet), DatoG(7))
-        Doc.ShowTextAt(473.0, CSng(ContRipet), DatoG(8))
-        Doc.ShowTextAt(500.0, CSng(ContRipet), FormattaADestra(DatoG(9), 1, 3))
-        Doc.ShowTextAt(545.0, CSng(ContRipet), DatoG(10))
+        Riga = 85
+        Doc.ShowTextAt(139, Riga, DatoG(4))
+        Doc.ShowTextAt(213, Riga, DatoG(5))
+        Doc.ShowTextAt(242, Riga, DatoG(6))
+        Doc.ShowTextAt(435, Riga, DatoG(7))
+        Doc.ShowTextAt(473, Riga, DatoG(8))
+        Doc.ShowTextAt(500, Riga, FormattaADestra(DatoG(9), 1, 3))
+        Doc.ShowTextAt(545, Riga, DatoG(10))
 
-        ContRipet = 98
-        Doc.ShowTextAt(139.0, CSng(ContRipet), DatoG(11))
-        Doc.ShowTextAt(175.0, CSng(ContRipet), DatoG(12))
-        Doc.ShowTextAt(213.0, CSng(ContRipet), DatoG(13))
-        Doc.ShowTextAt(242.0, CSng(ContRipet), DatoG(14))
-        Doc.ShowTextAt(435.0, CSng(ContRipet), DatoG(15))
-        Doc.ShowTextAt(473.0, CSng(ContRipet), DatoG(16))
-        Doc.ShowTextAt(500.0, CSng(ContRipet), FormattaADestra(DatoG(17), 1, 3))
-        Doc.ShowTextAt(545.0, CSng(ContRipet), DatoG(18))
+        Riga = 98
+        Doc.ShowTextAt(139, Riga, DatoG(11))
+        Doc.ShowTextAt(175, Riga, DatoG(12))
+        Doc.ShowTextAt(213, Riga, DatoG(13))
+        Doc.ShowTextAt(242, Riga, DatoG(14))
+        Doc.ShowTextAt(435, Riga, DatoG(15))
+        Doc.ShowTextAt(473, Riga, DatoG(16))
+        Doc.ShowTextAt(500, Riga, FormattaADestra(DatoG(17), 1, 3))
+        Doc.ShowTextAt(545, Riga, DatoG(18))
 
-        ContRipet = 110
-        Doc.ShowTextAt(139.0, CSng(ContRipet), DatoG(19))
-        Doc.ShowTextAt(175.0, CSng(ContRipet), DatoG(20))
-        Doc.ShowTextAt(213.0, CSng(ContRipet), DatoG(21))
-        Doc.ShowTextAt(242.0, CSng(ContRipet), DatoG(22))
-        Doc.ShowTextAt(435.0, CSng(ContRipet), DatoG(23))
-        Doc.ShowTextAt(473.0, CSng(ContRipet), DatoG(24))
-        Doc.ShowTextAt(500.0, CSng(ContRipet), FormattaADestra(DatoG(25), 1, 3))
-        Doc.ShowTextAt(545.0, CSng(ContRipet), DatoG(26))
+        Riga = 110
+        Doc.ShowTextAt(139, Riga, DatoG(19))
+        Doc.ShowTextAt(175, Riga, DatoG(20))
+        Doc.ShowTextAt(213, Riga, DatoG(21))
+        Doc.ShowTextAt(242, Riga, DatoG(22))
+        Doc.ShowTextAt(435, Riga, DatoG(23))
+        Doc.ShowTextAt(473, Riga, DatoG(24))
+        Doc.ShowTextAt(500, Riga, FormattaADestra(DatoG(25), 1, 3))
+        Doc.ShowTextAt(545, Riga, DatoG(26))
 
-        ContRipet = 122
-        Doc.ShowTextAt(139.0, CSng(ContRipet), DatoG(27))
-        Doc.ShowTextAt(175.0, CSng(ContRipet), DatoG(28))
-        Doc.ShowTextAt(213.0, CSng(ContRipet), DatoG(29))
-        Doc.ShowTextAt(242.0, CSng(ContRipet), DatoG(30))
-        Doc.ShowTextAt(435.0, CSng(ContRipet), DatoG(31))
-        Doc.ShowTextAt(473.0, CSng(ContRipet), DatoG(32))
-        Doc.ShowTextAt(500.0, CSng(ContRipet), FormattaADestra(DatoG(33), 1, 3))
-        Doc.ShowTextAt(545.0, CSng(ContRipet), DatoG(34))
+        Riga = 122
+        Doc.ShowTextAt(139, Riga, DatoG(27))
+        Doc.ShowTextAt(175, Riga, DatoG(28))
+        Doc.ShowTextAt(213, Riga, DatoG(29))
+        Doc.ShowTextAt(242, Riga, DatoG(30))
+        Doc.ShowTextAt(435, Riga, DatoG(31))
+        Doc.ShowTextAt(473, Riga, DatoG(32))
+        Doc.ShowTextAt(500, Riga, FormattaADestra(DatoG(33), 1, 3))
+        Doc.ShowTextAt(545, Riga, DatoG(34))
 
-        ContRipet = 134
-        Doc.ShowTextAt(139.0, CSng(ContRipet), DatoG(35))
-        Doc.ShowTextAt(175.0, CSng(ContRipet), DatoG(36))
-        Doc.ShowTextAt(213.0, CSng(ContRipet), DatoG(37))
-        Doc.ShowTextAt(242.0, CSng(ContRipet), DatoG(38))
-        Doc.ShowTextAt(435.0, CSng(ContRipet), DatoG(39))
-        Doc.ShowTextAt(473.0, CSng(ContRipet), DatoG(40))
-        Doc.ShowTextAt(500.0, CSng(ContRipet), FormattaADestra(DatoG(41), 1, 3))
-        Doc.ShowTextAt(545.0, CSng(ContRipet), DatoG(42))
+        Riga = 134
+        Doc.ShowTextAt(139, Riga, DatoG(35))
+        Doc.ShowTextAt(175, Riga, DatoG(36))
+        Doc.ShowTextAt(213, Riga, DatoG(37))
+        Doc.ShowTextAt(242, Riga, DatoG(38))
+        Doc.ShowTextAt(435, Riga, DatoG(39))
+        Doc.ShowTextAt(473, Riga, DatoG(40))
+        Doc.ShowTextAt(500, Riga, FormattaADestra(DatoG(41), 1, 3))
+        Doc.ShowTextAt(545, Riga, DatoG(42))
 
-        ContRipet = 146
-        Doc.ShowTextAt(139.0, CSng(ContRipet), DatoG(43))
-        Doc.ShowTextAt(175.0, CSng(ContRipet), DatoG(44))
-        Doc.ShowTextAt(213.0, CSng(ContRipet), DatoG(45))
-        Doc.ShowTextAt(242.0, CSng(ContRipet), DatoG(46))
-        Doc.ShowTextAt(435.0, CSng(ContRipet), DatoG(47))
-        Doc.ShowTextAt(473.0, CSng(ContRipet), DatoG(48))
-        Doc.ShowTextAt(500.0, CSng(ContRipet), FormattaADestra(DatoG(49), 1, 3))
-        Doc.ShowTextAt(545.0, CSng(ContRipet), DatoG(50))
+        Riga = 146
+        Doc.ShowTextAt(139, Riga, DatoG(43))
+        Doc.ShowTextAt(175, Riga, DatoG(44))
+        Doc.ShowTextAt(213, Riga, DatoG(45))
+        Doc.ShowTextAt(242, Riga, DatoG(46))
+        Doc.ShowTextAt(435, Riga, DatoG(47))
+        Doc.ShowTextAt(473, Riga, DatoG(48))
+        Doc.ShowTextAt(500, Riga, FormattaADestra(DatoG(49), 1, 3))
+        Doc.ShowTextAt(545, Riga, DatoG(50))
 
-        ContRipet = 158
-        Doc.ShowTextAt(139.0, CSng(ContRipet), DatoG(51))
-        Doc.ShowTextAt(175.0, CSng(ContRipet), DatoG(52))
-        Doc.ShowTextAt(213.0, CSng(ContRipet), DatoG(53))
-        Doc.ShowTextAt(242.0, CSng(ContRipet), DatoG(54))
-        Doc.ShowTextAt(435.0, CSng(ContRipet), DatoG(55))
-        Doc.ShowTextAt(473.0, CSng(ContRipet), DatoG(56))
-        Doc.ShowTextAt(500.0, CSng(ContRipet), FormattaADestra(DatoG(57), 1, 3))
-        Doc.ShowTextAt(545.0, CSng(ContRipet), DatoG(58))
+        Riga = 158
+        Doc.ShowTextAt(139, Riga, DatoG(51))
+        Doc.ShowTextAt(175, Riga, DatoG(52))
+        Doc.ShowTextAt(213, Riga, DatoG(53))
+        Doc.ShowTextAt(242, Riga, DatoG(54))
+        Doc.ShowTextAt(435, Riga, DatoG(55))
+        Doc.ShowTextAt(473, Riga, DatoG(56))
+        Doc.ShowTextAt(500, Riga, FormattaADestra(DatoG(57), 1, 3))
+        Doc.ShowTextAt(545, Riga, DatoG(58))
 
-        ContRipet = 170
-        Doc.ShowTextAt(139.0, CSng(ContRipet), DatoG(59))
-        Doc.ShowTextAt(175.0, CSng(ContRipet), DatoG(60))
-        Doc.ShowTextAt(213.0, CSng(ContRipet), DatoG(61))
-        Doc.ShowTextAt(242.0, CSng(ContRipet), DatoG(62))
-        Doc.ShowTextAt(435.0, CSng(ContRipet), DatoG(63))
-        Doc.ShowTextAt(473.0, CSng(ContRipet), DatoG(64))
-        Doc.ShowTextAt(500.0, CSng(ContRipet), FormattaADestra(DatoG(65), 1, 3))
-        Doc.ShowTextAt(545.0, CSng(ContRipet), DatoG(66))
+        Riga = 170
+        Doc.ShowTextAt(139, Riga, DatoG(59))
+        Doc.ShowTextAt(175, Riga, DatoG(60))
+        Doc.ShowTextAt(213, Riga, DatoG(61))
+        Doc.ShowTextAt(242, Riga, DatoG(62))
+        Doc.ShowTextAt(435, Riga, DatoG(63))
+        Doc.ShowTextAt(473, Riga, DatoG(64))
+        Doc.ShowTextAt(500, Riga, FormattaADestra(DatoG(65), 1, 3))
+        Doc.ShowTextAt(545, Riga, DatoG(66))
 
-        ContRipet = 182
+        Riga = 182
         If DatoG(67) = "0" Then DatoG(67) = ""
-        Doc.ShowTextAt(388.0, CSng(ContRipet), DatoG(67))
+        Doc.ShowTextAt(388, Riga, DatoG(67))
 
-        ContRipet = 219
+        Riga = 219
         ' Dato must reach index 775. The unused gaps (707 to 760 and 767 to 770) are not printed
         ' on this page.
-        Doc.ShowTextAt(135.0, CSng(ContRipet), Dato(701))
-        Doc.ShowTextAt(228.0, CSng(ContRipet), Dato(702))
-        Doc.ShowTextAt(300.0, CSng(ContRipet), Dato(703))
-        Doc.ShowTextAt(358.0, CSng(ContRipet), FormattaADestra(Dato(704), 11, 2))
+        Doc.ShowTextAt(135, Riga, Dato(701))
+        Doc.ShowTextAt(228, Riga, Dato(702))
+        Doc.ShowTextAt(300, Riga, Dato(703))
+        Doc.ShowTextAt(358, Riga, FormattaADestra(Dato(704), 11, 2))
 
-        ContRipet = 242
-        Doc.ShowTextAt(135.0, CSng(ContRipet), Dato(705))
+        Riga = 242
+        Doc.ShowTextAt(135, Riga, Dato(705))
         ' An empty flag becomes "0" so CBool yields False instead of throwing on an empty string.
         If Len(Dato(706)) = 0 Then Dato(706) = "0"
-        Doc.ShowTextAt(358.0, CSng(ContRipet), DaBooleanAX(CBool(Dato(706))))
+        Doc.ShowTextAt(358, Riga, DaBooleanAX(CBool(Dato(706))))
 
-        ContRipet = 281
-        Doc.ShowTextAt(125.0, CSng(ContRipet), FormattaADestra(Dato(761), 16, 2))
-        Doc.ShowTextAt(240.0, CSng(ContRipet), FormattaADestra(Dato(762), 16, 2))
-        Doc.ShowTextAt(362.0, CSng(ContRipet), FormattaADestra(Dato(763), 16, 2))
-        Doc.ShowTextAt(464.0, CSng(ContRipet), FormattaADestra(Dato(764), 16, 2))
-        ContRipet = 317
-        Doc.ShowTextAt(125.0, CSng(ContRipet), FormattaADestra(Dato(765), 16, 2))
-        Doc.ShowTextAt(240.0, CSng(ContRipet), FormattaADestra(Dato(766), 16, 2))
+        Riga = 281
+        Doc.ShowTextAt(125, Riga, FormattaADestra(Dato(761), 16, 2))
+        Doc.ShowTextAt(240, Riga, FormattaADestra(Dato(762), 16, 2))
+        Doc.ShowTextAt(362, Riga, FormattaADestra(Dato(763), 16, 2))
+        Doc.ShowTextAt(464, Riga, FormattaADestra(Dato(764), 16, 2))
+        Riga = 317
+        Doc.ShowTextAt(125, Riga, FormattaADestra(Dato(765), 16, 2))
+        Doc.ShowTextAt(240, Riga, FormattaADestra(Dato(766), 16, 2))
 
-        ContRipet = 353
-        Doc.ShowTextAt(125.0, CSng(ContRipet), FormattaADestra(Dato(771), 16, 2))
-        Doc.ShowTextAt(240.0, CSng(ContRipet), FormattaADestra(Dato(772), 16, 2))
-        Doc.ShowTextAt(362.0, CSng(ContRipet), FormattaADestra(Dato(773), 16, 2))
-        ContRipet = 389
-        Doc.ShowTextAt(125.0, CSng(ContRipet), FormattaADestra(Dato(774), 16, 2))
-        Doc.ShowTextAt(240.0, CSng(ContRipet), FormattaADestra(Dato(775), 16, 2))
+        Riga = 353
+        Doc.ShowTextAt(125, Riga, FormattaADestra(Dato(771), 16, 2))
+        Doc.ShowTextAt(240, Riga, FormattaADestra(Dato(772), 16, 2))
+        Doc.ShowTextAt(362, Riga, FormattaADestra(Dato(773), 16, 2))
+        Riga = 389
+        Doc.ShowTextAt(125, Riga, FormattaADestra(Dato(774), 16, 2))
+        Doc.ShowTextAt(240, Riga, FormattaADestra(Dato(775), 16, 2))
 
         SalvaFile(Doc)
 
