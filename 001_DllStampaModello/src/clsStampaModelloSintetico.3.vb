@@ -10,10 +10,7 @@ Partial Public Class clsStampaModelloSintetico
 
         Dim m_Doc As New PDFCreatorPilotLib.PDFDocument4
 
-        Dim Titolo1 As Integer
-        Dim Titolo2 As Integer
-        Dim Dato1 As String = ""
-        Dim Dato2 As String = ""
+        Dim Font As Integer
         Dim Y As Integer
 
 
@@ -24,9 +21,9 @@ Partial Public Class clsStampaModelloSintetico
         m_Doc.Open(PathModelli & "\2.pdf", "")
 
         ' Lucida Console is fixed-width, so padded amounts line up in their boxes.
-        Titolo1 = m_Doc.AddFont("Lucida Console", False, False, False, False, CType(1, fontCharset))
+        Font = m_Doc.AddFont("Lucida Console", False, False, False, False, fontCharset.CHARSET_DEFAULT)
 
-        m_Doc.UseFont(Titolo1, 8)
+        m_Doc.UseFont(Font, 8)
 
         '-------- Codice Fiscale di Registrazione
         m_Doc.ShowTextAt(128, 27, CF)
@@ -36,14 +33,10 @@ Partial Public Class clsStampaModelloSintetico
 
 
         If Len(MODULO) = 2 Then
-            Dato1 = Mid(MODULO, 1, 1)
-            Dato2 = Mid(MODULO, 2, 1)
-
-            m_Doc.ShowTextAt(544, 27, Dato1)
-            m_Doc.ShowTextAt(560, 27, Dato2)
+            m_Doc.ShowTextAt(544, 27, Mid(MODULO, 1, 1))
+            m_Doc.ShowTextAt(560, 27, Mid(MODULO, 2, 1))
         ElseIf Len(MODULO) = 1 Then
-            Dato1 = Mid(MODULO, 1, 1)
-            m_Doc.ShowTextAt(560, 27, Dato1)
+            m_Doc.ShowTextAt(560, 27, Mid(MODULO, 1, 1))
         End If
 
         ' Each Y value is one printed row of the template, and every X value is the left edge of a
@@ -76,7 +69,7 @@ Partial Public Class clsStampaModelloSintetico
                 ' Day and month are padded to two digits, so 5 becomes "05".
                 m_Doc.ShowTextAt(342, Y, Format(CDate(Dato(8)).Day, "00"))
                 m_Doc.ShowTextAt(366, Y, Format(CDate(Dato(8)).Month, "00"))
-                m_Doc.ShowTextAt(380, Y, CStr(CDate(Dato(8)).Year))
+                m_Doc.ShowTextAt(380, Y, CDate(Dato(8)).Year)
             End If
         End If
 
@@ -84,7 +77,7 @@ Partial Public Class clsStampaModelloSintetico
             If IsDate(Dato(9)) Then
                 m_Doc.ShowTextAt(428, Y, Format(CDate(Dato(9)).Day, "00"))
                 m_Doc.ShowTextAt(450, Y, Format(CDate(Dato(9)).Month, "00"))
-                m_Doc.ShowTextAt(476, Y, CStr(CDate(Dato(9)).Year))
+                m_Doc.ShowTextAt(476, Y, CDate(Dato(9)).Year)
             End If
         End If
 

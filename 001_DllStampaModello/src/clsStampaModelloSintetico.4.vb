@@ -49,7 +49,7 @@ Partial Public Class clsStampaModelloSintetico
             If IsDate(Dato(415)) Then
                 PdfBuilder.ShowTextAt(487, Riga, Format(CDate(Dato(415)).Day, "00"))
                 PdfBuilder.ShowTextAt(509, Riga, Format(CDate(Dato(415)).Month, "00"))
-                PdfBuilder.ShowTextAt(529, Riga, CStr(CDate(Dato(415)).Year))
+                PdfBuilder.ShowTextAt(529, Riga, CDate(Dato(415)).Year)
             End If
         End If
 
