@@ -11,7 +11,7 @@ Partial Public Class clsStampaModelloSintetico
     Public Sub CreaFoglio5(ByVal Dato() As String, ByVal PROGRESSIVO As String, ByVal MODULO As String, ByVal CF As String, ByVal DatoG1() As String, ByVal DatoG2() As String, ByVal DatoG3() As String, ByVal DatoG4() As String, ByVal DatoG5() As String)
 
         Dim doc As PDFDocument4
-        Dim id_f, i As Integer
+        Dim Font, i As Integer
         Dim n1, n2 As String
 
         doc = New PDFDocument4
@@ -22,11 +22,11 @@ Partial Public Class clsStampaModelloSintetico
         doc.SetLicenseData("YOUR_LICENSE_NAME", "YOUR_LICENSE_KEY")
         ' PathModelli must be set before this call, and the template "5.pdf" must exist in that
         ' folder.
-        doc.Open(PathModelli & "\" & "5.pdf")
+        doc.Open(PathModelli & "\5.pdf")
         ' Lucida Console is monospaced, so padded, right-aligned amounts line up at fixed
         ' positions.
-        id_f = doc.AddFont("Lucida Console", False, False, False, False)
-        doc.UseFont(id_f, 8)
+        Font = doc.AddFont("Lucida Console", False, False, False, False)
+        doc.UseFont(Font, 8)
 
         doc.ShowTextAt(128, 27, CF)
 

@@ -9,7 +9,7 @@ Partial Public Class clsStampaModelloSintetico
                ByVal MODULO As String, ByVal CF As String)
 
         Dim Pdf8 As New PDFCreatorPilotLib.PDFDocument4
-        Dim FontBarcode As Integer = 0
+        Dim Font As Integer
         Dim SUBMODULO1 As String = ""
         Dim SUBMODULO2 As String = ""
 
@@ -19,10 +19,10 @@ Partial Public Class clsStampaModelloSintetico
         Pdf8.SetLicenseData("Studio Esempio", "LICENSE-KEY-PLACEHOLDER")
 
         Pdf8.Open(PathModelli & "\8.pdf", "")
-        FontBarcode = Pdf8.AddFont("Lucida Console")
+        Font = Pdf8.AddFont("Lucida Console")
         ' Lucida Console is fixed width, so every character takes the same space in the boxes and
         ' amount fields.
-        Pdf8.UseFont(FontBarcode, 8)
+        Pdf8.UseFont(Font, 8)
 
         Pdf8.ShowTextAt(128, 27, CF)
 
@@ -191,9 +191,7 @@ Partial Public Class clsStampaModelloSintetico
     Sub CreaFoglio9(ByVal Dato() As String)
 
         Dim Pdf9 As New PDFCreatorPilotLib.PDFDocument4
-        Dim FontBarcode As Integer = 0
-        Dim SUBMODULO1 As String = ""
-        Dim SUBMODULO2 As String = ""
+        Dim Font As Integer
 
         ' An empty first value skips the page, as on the previous page.
         If Len(Dato(1)) = 0 Then Exit Sub
@@ -201,8 +199,8 @@ Partial Public Class clsStampaModelloSintetico
         Pdf9.SetLicenseData("Studio Esempio", "LICENSE-KEY-PLACEHOLDER")
         Pdf9.Open(PathModelli & "\9.pdf", "")
 
-        FontBarcode = Pdf9.AddFont("Lucida Console")
-        Pdf9.UseFont(FontBarcode, 8)
+        Font = Pdf9.AddFont("Lucida Console")
+        Pdf9.UseFont(Font, 8)
 
         Pdf9.ShowTextAt(108, 158, Dato(1))
 
@@ -228,22 +226,20 @@ Partial Public Class clsStampaModelloSintetico
     Sub CreaFoglio10(ByVal CFSPEZZATO() As String)
 
         Dim Pdf10 As New PDFCreatorPilotLib.PDFDocument4
-        Dim FontBarcode As Integer = 0
-        Dim SUBMODULO1 As String = ""
-        Dim SUBMODULO2 As String = ""
+        Dim Font As Integer
         Dim x As Short = 0
 
         Pdf10.SetLicenseData("Studio Esempio", "LICENSE-KEY-PLACEHOLDER")
         Pdf10.Open(PathModelli & "\10.pdf", "")
 
-        FontBarcode = Pdf10.AddFont("Lucida Console")
-        Pdf10.UseFont(FontBarcode, 8)
+        Font = Pdf10.AddFont("Lucida Console")
+        Pdf10.UseFont(Font, 8)
 
         x = 92
         ' Uses indices 1 to 16, so the array needs at least 17 elements. Index 0 is never printed.
         ' Characters sit 14 points apart, from x 92 to 92 + 15 × 14 = 302.
-        For xx As Integer = 1 To 16
-            Pdf10.ShowTextAt(x, 31, CFSPEZZATO(xx))
+        For Posizione As Integer = 1 To 16
+            Pdf10.ShowTextAt(x, 31, CFSPEZZATO(Posizione))
             x = x + 14
         Next
 
