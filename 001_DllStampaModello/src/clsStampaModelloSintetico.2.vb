@@ -17,9 +17,8 @@ Partial Public Class clsStampaModelloSintetico
     ''' </summary>
     Public Sub StampaDefinitivamente(Optional ByVal NomeFile As String = "", Optional ByVal CartellaDestinazioneSingoliFile As String = "", Optional ByVal StampaSingola As Boolean = False)
         On Error GoTo GestioneErrori
-        Dim Pross As New System.Diagnostics.Process
         Dim DesktopPath As String
-        Dim Ok As Integer = 1
+        Dim Numero As Integer = 1
 
         DesktopPath = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
         Dim NuovoNome As String = ""
@@ -27,7 +26,7 @@ Partial Public Class clsStampaModelloSintetico
         Pagine = Pagine + 1
         frmProg.Text = "Creazione file PDF in corso, attendere  (2/2).... "
 
-        Dim Path_Vecchio As String
+        Dim Cartella As String
         Dim Path_Nuovo As String
         Path_Nuovo = NomeFile
         ' The given name is used only together with a destination folder; without one, the desktop
@@ -36,7 +35,7 @@ Partial Public Class clsStampaModelloSintetico
             NomeFile = DesktopPath & "\Modello_CU_2019.pdf"
         Else
             If CartellaDestinazioneSingoliFile = "" Then
-                NomeFile = DesktopPath & "\" & "Modello_CU_2019.pdf"
+                NomeFile = DesktopPath & "\Modello_CU_2019.pdf"
             Else
                 NomeFile = CartellaDestinazioneSingoliFile & "\" & NomeFile & ".pdf"
             End If
@@ -48,9 +47,9 @@ Partial Public Class clsStampaModelloSintetico
         Do Until File.Exists(NomeFile) = False
             NuovoNome = System.IO.Path.GetFileName(Path_Nuovo)
             NuovoNome = Replace(NuovoNome, ".pdf", "")
-            Path_Vecchio = Path.GetDirectoryName(Path_Nuovo) & "\"
-            NomeFile = Path_Vecchio & NuovoNome & "- Copia(" & Ok & ").pdf"
-            Ok = Ok + 1
+            Cartella = Path.GetDirectoryName(Path_Nuovo) & "\"
+            NomeFile = Cartella & NuovoNome & "- Copia(" & Numero & ").pdf"
+            Numero = Numero + 1
         Loop
 
         ' Pages are merged in list order: item 0 is opened as the base document and the rest are
@@ -66,13 +65,13 @@ Partial Public Class clsStampaModelloSintetico
         PDFPrincipale = New PDFDocument4Class
         PDFPrincipale.SetLicenseData("Ditta Esempio", "LICENSE-KEY-PLACEHOLDER")
         PDFPrincipale.Open(FrmL.lstvLista.Items(0).Text, "")
-        For Ok = 1 To FrmL.lstvLista.Items.Count - 1
-            PDFPrincipale.Append(FrmL.lstvLista.Items(Ok).Text, "")
+        For Numero = 1 To FrmL.lstvLista.Items.Count - 1
+            PDFPrincipale.Append(FrmL.lstvLista.Items(Numero).Text, "")
             Thread.Sleep(1000)
             Pagine = Pagine + 1
             frmProg.Text = "Creazione file PDF in corso, attendere (2/2).... " & Pagine.ToString
             frmProg.Refresh()
-        Next Ok
+        Next Numero
 
         PDFPrincipale.SaveToFile(NomeFile, False)
         FrmL.Close()
@@ -109,7 +108,6 @@ GestioneErrori:
         NomeF = Replace(NomeF, "/", "")
         NomeF = Replace(NomeF, "\", "")
         NomeF = Replace(NomeF, ":", "")
-        NomeF = Replace(NomeF, ".", "")
         NomeF = Replace(NomeF, ".", "")
         NomeF = Replace(NomeF, " ", "")
         NomeF = Trim(NomeF) & "PDF00.pdf"
@@ -152,11 +150,11 @@ GestioneErrori:
     ''' Clears Da through L inclusive. An out-of-range index stops the clearing without an error.
     ''' </summary>
     Private Sub SvuotaCampi(ByVal DatoS() As String, ByVal Da As Short, ByVal L As Short)
-        Dim Ok As Short
+        Dim Indice As Short
         Try
-            For Ok = Da To L
-                DatoS(Ok) = ""
-            Next Ok
+            For Indice = Da To L
+                DatoS(Indice) = ""
+            Next Indice
         Catch ex As Exception
         End Try
 
