@@ -8,7 +8,7 @@ Partial Public Class clsStampaModelloSintetico
     Private EMAILAZ As String = ""
     Private CFINTERMEDIARIO As String = ""
     ' Empty until IniziaStampa is given a Progressivo.
-    Private FiltroSingoloprogessivo As String = ""
+    Private FiltroSingoloProgressivo As String = ""
     Private IDs As String = ""
 
     Public Sub New()

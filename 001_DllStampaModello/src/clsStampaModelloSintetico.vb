@@ -90,7 +90,7 @@ Partial Public Class clsStampaModelloSintetico
             ' A non-zero Progressivo restricts the person query to that one record. With 0 the
             ' filter field is not assigned here.
             If Progressivo <> 0 Then
-                FiltroSingoloprogessivo = " AND PROGRESSIVO=" & Progressivo & " "
+                FiltroSingoloProgressivo = " AND PROGRESSIVO=" & Progressivo & " "
             End If
 
             Cursor.Current = Cursors.WaitCursor
@@ -191,17 +191,17 @@ Partial Public Class clsStampaModelloSintetico
             ' name read from the table, never the raw CampoDOrdinamento text.
             Dim ColonnaOrdinamento As String = NomeColonnaD(CampoDOrdinamento)
 
-            Dim FiltroSingoloprogressivoaZIENDA As String = ""
+            Dim FiltroCampoOrdinamento As String = ""
             If CampoOrdinamentoDaStampare <> "" Then
                 ' The filter compares the chosen column with the given value as a quoted string.
                 ' It is applied only when a value is passed.
-                FiltroSingoloprogressivoaZIENDA = " AND " & ColonnaOrdinamento & "='" & CampoOrdinamentoDaStampare & "'"
+                FiltroCampoOrdinamento = " AND " & ColonnaOrdinamento & "='" & CampoOrdinamentoDaStampare & "'"
             End If
 
 
             ' One pass per person in D, in the order of the chosen column. Each pass builds the
             ' frontispiece and then one set of pages per G1, H and L module.
-            ril.Open("SELECT * FROM D WHERE ID=" & Idc & "  AND CodiceAz='" & CodiceAzienda & "'" & FiltroSingoloprogessivo & FiltroSingoloprogressivoaZIENDA & " ORDER BY " & ColonnaOrdinamento & "", BasCostanti.Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
+            ril.Open("SELECT * FROM D WHERE ID=" & Idc & "  AND CodiceAz='" & CodiceAzienda & "'" & FiltroSingoloProgressivo & FiltroCampoOrdinamento & " ORDER BY " & ColonnaOrdinamento & "", BasCostanti.Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             Do While Not ril.EOF
 
                 'QUADRO A 
@@ -927,9 +927,6 @@ Partial Public Class clsStampaModelloSintetico
                         modelloLB(K1) = ril1.Fields("LB001" & Format(K1, "000").ToString).Value
                     Next K1
                     For K1 = 201 To 216
-                        modelloLB(K1) = ril1.Fields("LB001" & Format(K1, "000").ToString).Value
-                    Next K1
-                    For K1 = 301 To 316
                         modelloLB(K1) = ril1.Fields("LB001" & Format(K1, "000").ToString).Value
                     Next K1
                     For K1 = 301 To 316
