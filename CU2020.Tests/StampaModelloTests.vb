@@ -1,6 +1,6 @@
 Public Class StampaModelloTests
 
-    Private ReadOnly Modelli As String = Path.Combine(Radice, "001_DllStampaModello", "Modelli")
+    Private ReadOnly Modelli As String = Path.Combine(Radice, "DllStampaModello", "Modelli")
 
     Public Sub New()
         ' The program prints with Italian separators (frmStart_Load).

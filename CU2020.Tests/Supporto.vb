@@ -22,7 +22,7 @@ Module Supporto
     ''' <summary>A database file made from the shipped schema and, when asked, the example data.</summary>
     Public Function NuovoDatabase(ByVal ConEsempio As Boolean) As String
         Dim NomeFile As String = Path.Combine(NuovaCartella(), "DatiCU2020.mdb")
-        Esegui(NomeFile, File.ReadAllText(Path.Combine(Radice, "002_CU2020", "src", "DatiCU2020.sql")))
+        Esegui(NomeFile, File.ReadAllText(Path.Combine(Radice, "CU2020", "DatiCU2020.sql")))
         If ConEsempio Then Esegui(NomeFile, File.ReadAllText(Path.Combine(Radice, "examples", "esempio.sql")))
         Return NomeFile
     End Function

@@ -1,7 +1,7 @@
 -- Sample data for the library's example: one company, its frontispiece and two persons.
 -- The first has a G1 module with G2 and G3 rows, one H row and one L row; the second has a G1
 -- module only (its date DB001415 left unset), so it gets pages 9 and 10. Make the database with:
---   sqlite3 esempio.mdb < ../002_CU2020/src/DatiCU2020.sql && sqlite3 esempio.mdb < esempio.sql
+--   sqlite3 esempio.mdb < ../CU2020/DatiCU2020.sql && sqlite3 esempio.mdb < esempio.sql
 INSERT INTO AB_AZIENDE (CodiceAz, CF, PERSONA, RS, TEL_FAX, EMAIL, RCFRS, RCF, RCODICECARICA, RCOGNOME, RNOME, COMUNE, PR, CAP, INDIRIZZO, CODICEATTIVITA, CODICESEDE)
 VALUES ('AZ01', '01234567890', 0, 'ROSSI COSTRUZIONI SRL', '0511234567', 'info@rossi.example', 'RSSMRA60A01A944X', '01234567890', '1', 'ROSSI', 'MARIO', 'BOLOGNA', 'BO', '40100', 'VIA ROMA 1', '412000', '1');
 
