@@ -25,10 +25,10 @@ Partial Class frmStart
         Me.components = New System.ComponentModel.Container()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmStart))
         Me.openfiledialogDatabase = New System.Windows.Forms.OpenFileDialog()
-        Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
+        Me.TimerAvvio = New System.Windows.Forms.Timer(Me.components)
         Me.Version = New System.Windows.Forms.Label()
         Me.ApplicationTitle = New System.Windows.Forms.Label()
-        Me.Timer2 = New System.Windows.Forms.Timer(Me.components)
+        Me.TimerDissolvenza = New System.Windows.Forms.Timer(Me.components)
         Me.lblConversioni = New System.Windows.Forms.Label()
         Me.PictureBoxOnda = New System.Windows.Forms.PictureBox()
         Me.PictureBoxLogo = New System.Windows.Forms.PictureBox()
@@ -44,9 +44,9 @@ Partial Class frmStart
         Me.openfiledialogDatabase.FileName = "DatiCU2020.mdb"
         Me.openfiledialogDatabase.Filter = "File Dati|*.mdb"
         '
-        'Timer1
+        'TimerAvvio
         '
-        Me.Timer1.Interval = 5000
+        Me.TimerAvvio.Interval = 5000
         '
         'Version
         '
@@ -70,9 +70,9 @@ Partial Class frmStart
         Me.ApplicationTitle.Text = "Certificazione Unica 2020"
         Me.ApplicationTitle.TextAlign = System.Drawing.ContentAlignment.BottomLeft
         '
-        'Timer2
+        'TimerDissolvenza
         '
-        Me.Timer2.Interval = 500
+        Me.TimerDissolvenza.Interval = 500
         '
         'lblConversioni
         '
@@ -147,10 +147,10 @@ Partial Class frmStart
 
     End Sub
     Friend WithEvents openfiledialogDatabase As System.Windows.Forms.OpenFileDialog
-    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents TimerAvvio As System.Windows.Forms.Timer
     Friend WithEvents Version As System.Windows.Forms.Label
     Friend WithEvents ApplicationTitle As System.Windows.Forms.Label
-    Friend WithEvents Timer2 As System.Windows.Forms.Timer
+    Friend WithEvents TimerDissolvenza As System.Windows.Forms.Timer
     Friend WithEvents lblConversioni As System.Windows.Forms.Label
     Friend WithEvents PictureBoxOnda As System.Windows.Forms.PictureBox
     Friend WithEvents PictureBoxLogo As System.Windows.Forms.PictureBox

@@ -21,8 +21,8 @@ Public NotInheritable Class frmStart
          "." & _
          My.Application.Info.Version.Minor
 
-        Timer1.Enabled = True
-        Timer2.Enabled = True
+        TimerAvvio.Enabled = True
+        TimerDissolvenza.Enabled = True
 
         ValoreOP = 1
 
@@ -31,7 +31,7 @@ Public NotInheritable Class frmStart
     End Sub
 
     ''' <summary>
-    ''' Clicking the form, main logo, version or title starts at once instead of waiting for Timer1.
+    ''' Clicking the form, main logo, version or title starts at once instead of waiting for TimerAvvio.
     ''' </summary>
     Private Sub Form_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseClick, PictureBoxLogo.MouseClick, Version.MouseClick, ApplicationTitle.MouseClick
         EseguiProgramma()
@@ -44,8 +44,8 @@ Public NotInheritable Class frmStart
 
         ' Both timers are stopped and the form disabled first, so a later tick or click cannot
         ' re-enter this method while dialogs and DoEvents pump messages.
-        Timer1.Enabled = False
-        Timer2.Enabled = False
+        TimerAvvio.Enabled = False
+        TimerDissolvenza.Enabled = False
         Me.Enabled = False
 
         Cursor.Current = Windows.Forms.Cursors.AppStarting
@@ -179,15 +179,15 @@ Err_EseguiProgramma:
         CKR = Nothing
     End Sub
 
-    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
+    Private Sub TimerAvvio_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimerAvvio.Tick
         EseguiProgramma()
     End Sub
 
     ''' <summary>
-    ''' Fires every 500 ms starting from opacity 1. When Timer1 fires at 5000 ms, ten ticks have
+    ''' Fires every 500 ms starting from opacity 1. When TimerAvvio fires at 5000 ms, ten ticks have
     ''' run, so the splash is at 1 - 10 × 0.05 = 0.5 opacity.
     ''' </summary>
-    Private Sub Timer2_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer2.Tick
+    Private Sub TimerDissolvenza_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimerDissolvenza.Tick
         ValoreOP = ValoreOP - 0.05
         Me.Opacity = ValoreOP
     End Sub
