@@ -18,7 +18,7 @@ Partial Public Class clsStampaModelloSintetico
         PdfBuilder.Open(PathModelli & "\3.pdf", "")
         ' Lucida Console is monospaced, so padded strings take a width that depends only on
         ' their length, which keeps digits aligned inside the printed boxes.
-        Font = PdfBuilder.AddFont("Lucida Console", False, False, False, False, PDFCreatorPilotLib.fontCharset.DefaultCharset)
+        Font = PdfBuilder.AddFont("Lucida Console", False, False, False, False, PDFCreatorPilotLib.fontCharset.CHARSET_DEFAULT)
         PdfBuilder.UseFont(Font, 8)
         PdfBuilder.ShowTextAt(128, 27, CF)
 

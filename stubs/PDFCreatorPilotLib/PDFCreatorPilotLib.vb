@@ -7,7 +7,6 @@ Namespace Global.PDFCreatorPilotLib
 
     Public Enum fontCharset
         CHARSET_DEFAULT = 1
-        DefaultCharset = 1
     End Enum
 
     Public Class PDFDocument4
